@@ -56,7 +56,7 @@ Public Class FlexList
                           Where Not x.Field(Of String)("EntryType").StartsWith("Collection")
                           Select x.Field(Of Integer)("EntryId")).ToList
 
-            For Each sql In From x In allEntries
+            For Each sql As DataRow In From x In allEntries
                             Where x.Field(Of String)("EntryType").StartsWith("Collection")
                             Select x
                 Dim row = sql
