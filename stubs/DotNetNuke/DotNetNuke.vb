@@ -107,3 +107,16 @@ Namespace Services.Exceptions
         End Sub
     End Module
 End Namespace
+
+Namespace UI.UserControls
+    Public Class LabelControl
+        Inherits UserControl
+
+        Public Property Text As String
+        Public Property ControlName As String
+
+        Protected Overrides Sub Render(writer As HtmlTextWriter)
+            writer.Write("<label for=""{0}"">{1}</label>", NamingContainer.FindControl(ControlName).ClientID, HttpUtility.HtmlEncode(Text))
+        End Sub
+    End Class
+End Namespace

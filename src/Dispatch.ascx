@@ -1,0 +1,1 @@
+<%@ Control Language="vb" AutoEventWireup="false" CodeBehind="Dispatch.ascx.vb" Inherits="Welnovel.DNN.Modules.DMX.FlexList.Dispatch" %>

@@ -1,0 +1,1 @@
+// FlexList's client script: a placeholder, the tree needs none yet.
