@@ -1,5 +1,4 @@
 Imports System.Reflection
-Imports System.Web
 Imports ComponentArt.Web.UI
 Imports DotNetNuke.Entities.Modules
 Imports Welnovel.DNN.Modules.DMX.Controls

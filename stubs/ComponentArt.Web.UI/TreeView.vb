@@ -1,8 +1,5 @@
 ' Stand-in for the ComponentArt tree: renders its nodes as nested lists, all expanded, with no
 ' client script.
-Imports System.Web
-Imports System.Web.UI
-Imports System.Web.UI.WebControls
 
 Public Class TreeView
     Inherits WebControl

@@ -1,6 +1,4 @@
 ' Stand-in for DNN's host page: shows module 1 of portal 0, or with ?ctl=Settings its settings.
-Imports System.Web.UI
-Imports System.Web.UI.WebControls
 Imports DotNetNuke.Entities.Modules
 
 Namespace Framework

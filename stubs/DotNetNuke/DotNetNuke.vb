@@ -1,9 +1,6 @@
 ' Stand-in for the DotNetNuke host: only the members the add-on calls. Module settings are kept in
 ' memory for the life of the process, in place of DNN's database.
 Imports System.Collections.Concurrent
-Imports System.Data
-Imports System.Web
-Imports System.Web.UI
 
 Namespace Entities.Modules
     Public Class ModuleInfo

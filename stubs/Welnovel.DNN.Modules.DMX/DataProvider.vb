@@ -1,5 +1,4 @@
 ' Stand-in for the library module's data layer: the library is a DataSet (~/App_Data/library.xml).
-Imports System.Data
 Imports System.Web.Hosting
 
 Namespace Data

@@ -1,6 +1,5 @@
 ' Stand-in for the library module's entry picker: "/" for the top of the library, then the portal's
 ' entries of one type by path.
-Imports System.Web.UI.WebControls
 Imports Welnovel.DNN.Modules.DMX.Data
 
 Namespace Controls
