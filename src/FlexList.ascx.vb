@@ -101,14 +101,14 @@ Public Class FlexList
             Dim appPath = DotNetNuke.Common.Globals.ResolveUrl("~/")
             If Not DotNetNuke.Common.Globals.ApplicationPath = "" AndAlso appPath.StartsWith(DotNetNuke.Common.Globals.ApplicationPath) Then
                 If System.Web.HttpContext.Current Is Nothing Then
-                    appPath = DotNetNuke.Common.Globals.AddHTTP(System.Web.HttpContext.Current.Request.Url.Host & appPath)
+                    ' Without a request there is no host to name, so the links stay relative to the site.
                 Else
                     appPath = DotNetNuke.Common.Globals.AddHTTP(System.Web.HttpContext.Current.Request.Url.Host & CStr(IIf(System.Web.HttpContext.Current.Request.Url.Port = 80, "", ":" & System.Web.HttpContext.Current.Request.Url.Port.ToString)) & appPath)
                 End If
             Else
                 If appPath.StartsWith("/") Then
                     If System.Web.HttpContext.Current Is Nothing Then
-                        appPath = DotNetNuke.Common.Globals.AddHTTP(System.Web.HttpContext.Current.Request.Url.Host & appPath)
+                        ' Without a request there is no host to name, so the links stay relative to the site.
                     Else
                         appPath = DotNetNuke.Common.Globals.AddHTTP(System.Web.HttpContext.Current.Request.Url.Host & CStr(IIf(System.Web.HttpContext.Current.Request.Url.Port = 80, "", ":" & System.Web.HttpContext.Current.Request.Url.Port.ToString)) & appPath)
                     End If
@@ -137,7 +137,7 @@ Public Class FlexList
                 ' Entry types are matched by prefix, so every type starting with "File" links to
                 ' the download page.
                 If entryType.StartsWith("File") Then
-                    n.NavigateUrl = appPath & String.Format("/DesktopModules/Welnovel/DMX/Download.aspx?PortalId={0}&EntryId={1}&Method=attachment", Me.PortalId, CStr(dr("EntryId")))
+                    n.NavigateUrl = appPath & String.Format("DesktopModules/Welnovel/DMX/Download.aspx?PortalId={0}&EntryId={1}&Method=attachment", Me.PortalId, CStr(dr("EntryId")))
                     n.CssClass = "File"
 
                 ElseIf entryType.StartsWith("Hyperlink") Then
