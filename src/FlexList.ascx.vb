@@ -101,14 +101,14 @@ Public Class FlexList
             Dim appPath = DotNetNuke.Common.Globals.ResolveUrl("~/")
             If Not DotNetNuke.Common.Globals.ApplicationPath = "" AndAlso appPath.StartsWith(DotNetNuke.Common.Globals.ApplicationPath) Then
                 If System.Web.HttpContext.Current Is Nothing Then
-                    ' Without a request there is no host to name, so the links stay relative to the site.
+                    ' Without a request there is no host, so links stay relative to the site.
                 Else
                     appPath = DotNetNuke.Common.Globals.AddHTTP(System.Web.HttpContext.Current.Request.Url.Host & CStr(IIf(System.Web.HttpContext.Current.Request.Url.Port = 80, "", ":" & System.Web.HttpContext.Current.Request.Url.Port.ToString)) & appPath)
                 End If
             Else
                 If appPath.StartsWith("/") Then
                     If System.Web.HttpContext.Current Is Nothing Then
-                        ' Without a request there is no host to name, so the links stay relative to the site.
+                        ' Without a request there is no host, so links stay relative to the site.
                     Else
                         appPath = DotNetNuke.Common.Globals.AddHTTP(System.Web.HttpContext.Current.Request.Url.Host & CStr(IIf(System.Web.HttpContext.Current.Request.Url.Port = 80, "", ":" & System.Web.HttpContext.Current.Request.Url.Port.ToString)) & appPath)
                     End If
