@@ -45,21 +45,15 @@ Public Class FlexList
         ' Clearing first keeps a repeated DataBind call from adding every node twice.
         tvDocuments.Nodes.Clear()
 
-        Dim allEntries As DataTable = Nothing
-        allEntries = DotNetNuke.Common.Globals.ConvertDataReaderToDataTable(DataProvider.Instance().GetEntriesByPortal(Portal.PortalID, User.UserID, False, -1, False, True, True, False, False, False, Locale, Me.Settings.WhereClause, ""))
+        Dim allEntries As DataTable = DotNetNuke.Common.Globals.ConvertDataReaderToDataTable(DataProvider.Instance().GetEntriesByPortal(Portal.PortalID, User.UserID, False, -1, False, True, True, False, False, False, Locale, Me.Settings.WhereClause, ""))
         ' When empty folders are hidden, a folder is dropped if no file or link has a path
         ' starting with the folder's path. A folder "/A/" whose only content is an empty subfolder
         ' "/A/B/" is dropped along with that subfolder.
         If Not Me.Settings.ShowAllFolders Then
             Dim removeList As New List(Of DataRow)
-            Dim docIds = (From x In allEntries
-                          Where Not x.Field(Of String)("EntryType").StartsWith("Collection")
-                          Select x.Field(Of Integer)("EntryId")).ToList
-
-            For Each sql As DataRow In From x In allEntries
+            For Each row As DataRow In From x In allEntries
                             Where x.Field(Of String)("EntryType").StartsWith("Collection")
                             Select x
-                Dim row = sql
                 Dim path = row.Field(Of String)("Path")
                 If (From x In allEntries
                     Where Not x.Field(Of String)("EntryType").StartsWith("Collection") And x.Field(Of String)("Path").StartsWith(path)).Count = 0 Then
