@@ -34,9 +34,8 @@ Public Class Settings
 
                 ' The template list holds every .ascx file in the add-on folder.
                 Dim info As New DirectoryInfo(Server.MapPath(ResolveUrl("~/DesktopModules/Welnovel/DMX/Addons/FlexList/")))
-                Dim fic As FileInfo() = info.GetFiles("*.ascx")
 
-                ddControlToLoad.DataSource = fic
+                ddControlToLoad.DataSource = info.GetFiles("*.ascx")
                 ddControlToLoad.DataBind()
                 Try
                     ' Dispatch.ascx and Settings.ascx are taken out of the template choices.
