@@ -51,7 +51,7 @@ Public Class FlexList
         ' "/A/B/" is dropped along with that subfolder.
         If Not Me.Settings.ShowAllFolders Then
             Dim removeList As New List(Of DataRow)
-            For Each row As DataRow In From x In allEntries
+            For Each row In From x In allEntries
                             Where x.Field(Of String)("EntryType").StartsWith("Collection")
                             Select x
                 Dim path = row.Field(Of String)("Path")
